@@ -140,12 +140,12 @@ static int sram_io(long offset, void *data, long size, int write)
 
 /* ---- Called by FcMirrorVCS, PelreVel and WindowsApplication1 (and SampAP's open/close) ---- */
 
-long long fcsoftrasOpenP(void)
+int fcsoftrasOpenP(void)
 {
 	return load() ? FCSRASAPI_SUCCESS : FCSRASAPI_DRVERR;
 }
 
-long long fcsoftrasCloseP(void)
+int fcsoftrasCloseP(void)
 {
 	return load() ? FCSRASAPI_SUCCESS : FCSRASAPI_DRVERR;
 }

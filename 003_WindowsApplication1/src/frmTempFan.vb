@@ -144,7 +144,7 @@ Friend Class frmTempFan
                         ' Each fan's speed is two bytes, low byte first, starting at byte 2. Fan i
                         ' uses bytes i*2+2 and i*2+3, so bytes 184 and 11 give 184 + 11*256 =
                         ' 3000.
-                        lblFanAry(i).Text = strFan(i) & CInt([byVal](i * 2 + 2) + [byVal](i * 2 + 3) * 256S)
+                        lblFanAry(i).Text = strFan(i) & CInt([byVal](i * 2 + 2) + [byVal](i * 2 + 3) * 256)
 				Else
                         lblFanAry(i).Text = strFan(i) & "None"
                     End If

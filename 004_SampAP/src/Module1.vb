@@ -68,11 +68,11 @@ Module Module1
 	' *** Support Function ***
 	Declare Function fcsoftrasOpen _
 	   Lib "FcSrasapiP.dll" Alias "fcsoftrasOpenP" _
-		() As Long
+		() As Integer
 
 	Declare Function fcsoftrasClose _
 	   Lib "FcSrasapiP.dll" Alias "fcsoftrasCloseP" _
-		() As Long
+		() As Integer
 
 	Declare Function fcrasRegisterAlarmApWindow _
 	   Lib "FcSrasapiP.dll" Alias "_fcrasRegisterAlarmApWindowP@4" _
