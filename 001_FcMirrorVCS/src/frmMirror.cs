@@ -32,11 +32,11 @@ namespace FcMirrorVCS
 		private const byte HDDSTS_PRI_SRV		= 0x20    			  ;       // $ Slave of [PRIMARY(DRIVE1)]
 		private const byte HDDSTS_SEC_MAS		= 0x30   			   ;        // $ Master of [SECONDARY(DRIVE2)]
 		private const byte HDDSTS_SEC_SRV		= 0x40    			  ;       // $ Slave of [SECONDARY(DRIVE2)]
-		private const byte HDDSTS_MRR_DRV1		= (byte)0x01      ;       // $ DRIVE1
-		private const byte HDDSTS_MRR_DRV2		= (byte)0x02     ;       // $ DRIVE2
-		private const byte HDDCONN_SMARTERR_BIT	= ( byte )0x01    ;       // $ S.M.A.R.T. Error
-		private const byte HDDCONN_CONNECT_BIT 	= ( byte )0x40     ;       // $ Connect
-		private const byte HDDCONN_MIRROR_BIT 	= ( byte )0x80     ;      // $ Mirroring
+		private const byte HDDSTS_MRR_DRV1		= 0x01      ;       // $ DRIVE1
+		private const byte HDDSTS_MRR_DRV2		= 0x02     ;       // $ DRIVE2
+		private const byte HDDCONN_SMARTERR_BIT	= 0x01    ;       // $ S.M.A.R.T. Error
+		private const byte HDDCONN_CONNECT_BIT 	= 0x40     ;       // $ Connect
+		private const byte HDDCONN_MIRROR_BIT 	= 0x80     ;      // $ Mirroring
 		private const byte HDDSTS_NORMAL		= 0x00     ;					// $ 正常
 		private const byte HDDSTS_ERR_DRV1		= 0x10   ;                   // $ PRIMARY（DRIVE1）エラー
 		private const byte HDDSTS_ERR_DRV2		= 0x11    ;                  // $ SECONDARY（DRIVE2）エラー
