@@ -128,14 +128,14 @@ Friend Class frmTempFan
         '  buff(1) : 無し(0x00)
         '--------------------------------------------------------------
         Dim byFan As Byte() = New Byte(0) {}
-		Dim [byVal] As Byte() = New Byte(11) {}
+		Dim bySpeed As Byte() = New Byte(11) {}
 		Dim ret As Short
 		Dim i As Short
 
         ' Presence is read first. Speeds are read only when it succeeds.
         ret = fcsoftrasGetFanInf(byFan)
         If FCSRASAPI_SUCCESS = ret Then
-            ret = fcsoftrasGetFan([byVal])
+            ret = fcsoftrasGetFan(bySpeed)
             If FCSRASAPI_SUCCESS = ret Then
                 For i = 0 To 4
                     ' Bit i of the single presence byte marks fan i as fitted. For example, 2^2 =
@@ -144,7 +144,7 @@ Friend Class frmTempFan
                         ' Each fan's speed is two bytes, low byte first, starting at byte 2. Fan i
                         ' uses bytes i*2+2 and i*2+3, so bytes 184 and 11 give 184 + 11*256 =
                         ' 3000.
-                        lblFanAry(i).Text = strFan(i) & CInt([byVal](i * 2 + 2) + [byVal](i * 2 + 3) * 256)
+                        lblFanAry(i).Text = strFan(i) & (bySpeed(i * 2 + 2) + bySpeed(i * 2 + 3) * 256)
 				Else
                         lblFanAry(i).Text = strFan(i) & "None"
                     End If
