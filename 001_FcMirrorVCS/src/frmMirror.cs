@@ -47,7 +47,7 @@ namespace FcMirrorVCS
 		private const byte HDDSTS_RECON_SKIP_1	= 0x30  ;                    // $ Skip
 		private const byte HDDSTS_RECON_SKIP_2	= 0x31   ;                   // $ Skip
 		private const byte HDDSTS_PATROLRD		= 0x50    ;                  // $ Patrol read
-		public System.Windows.Forms.Label lblAllow;
+		public System.Windows.Forms.Label lblArrow;
 		public System.Windows.Forms.Label lblSmartState;
 		public System.Windows.Forms.Label lblDrive2;
 		public System.Windows.Forms.Label lblDrive1;
@@ -91,7 +91,7 @@ namespace FcMirrorVCS
 		{
 			this.components = new System.ComponentModel.Container();
 			System.Resources.ResourceManager resources = new System.Resources.ResourceManager(typeof(frmMirror));
-			this.lblAllow = new System.Windows.Forms.Label();
+			this.lblArrow = new System.Windows.Forms.Label();
 			this.lblSmartState = new System.Windows.Forms.Label();
 			this.lblDrive2 = new System.Windows.Forms.Label();
 			this.lblDrive1 = new System.Windows.Forms.Label();
@@ -100,20 +100,20 @@ namespace FcMirrorVCS
 			this.timer1 = new System.Windows.Forms.Timer(this.components);
 			this.SuspendLayout();
 			// 
-			// lblAllow
+			// lblArrow
 			// 
-			this.lblAllow.Anchor = ((System.Windows.Forms.AnchorStyles)((System.Windows.Forms.AnchorStyles.Top | System.Windows.Forms.AnchorStyles.Bottom)));
-			this.lblAllow.BackColor = System.Drawing.SystemColors.Control;
-			this.lblAllow.Cursor = System.Windows.Forms.Cursors.Default;
-			this.lblAllow.Font = new System.Drawing.Font("ＭＳ Ｐゴシック", 12F, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, ((System.Byte)(128)));
-			this.lblAllow.ForeColor = System.Drawing.SystemColors.ControlText;
-			this.lblAllow.Location = new System.Drawing.Point(98, 40);
-			this.lblAllow.Name = "lblAllow";
-			this.lblAllow.RightToLeft = System.Windows.Forms.RightToLeft.No;
-			this.lblAllow.Size = new System.Drawing.Size(45, 19);
-			this.lblAllow.TabIndex = 9;
-			this.lblAllow.Text = "Label1";
-			this.lblAllow.TextAlign = System.Drawing.ContentAlignment.MiddleCenter;
+			this.lblArrow.Anchor = ((System.Windows.Forms.AnchorStyles)((System.Windows.Forms.AnchorStyles.Top | System.Windows.Forms.AnchorStyles.Bottom)));
+			this.lblArrow.BackColor = System.Drawing.SystemColors.Control;
+			this.lblArrow.Cursor = System.Windows.Forms.Cursors.Default;
+			this.lblArrow.Font = new System.Drawing.Font("ＭＳ Ｐゴシック", 12F, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, ((System.Byte)(128)));
+			this.lblArrow.ForeColor = System.Drawing.SystemColors.ControlText;
+			this.lblArrow.Location = new System.Drawing.Point(98, 40);
+			this.lblArrow.Name = "lblArrow";
+			this.lblArrow.RightToLeft = System.Windows.Forms.RightToLeft.No;
+			this.lblArrow.Size = new System.Drawing.Size(45, 19);
+			this.lblArrow.TabIndex = 9;
+			this.lblArrow.Text = "Label1";
+			this.lblArrow.TextAlign = System.Drawing.ContentAlignment.MiddleCenter;
 			// 
 			// lblSmartState
 			// 
@@ -180,7 +180,7 @@ namespace FcMirrorVCS
 			// 
 			this.AutoScaleBaseSize = new System.Drawing.Size(5, 12);
 			this.ClientSize = new System.Drawing.Size(244, 88);
-			this.Controls.Add(this.lblAllow);
+			this.Controls.Add(this.lblArrow);
 			this.Controls.Add(this.lblSmartState);
 			this.Controls.Add(this.lblDrive2);
 			this.Controls.Add(this.lblDrive1);
@@ -253,19 +253,19 @@ namespace FcMirrorVCS
 					lblSmartState.Text = "Normal";
 					LedDrive1.BackColor = Color.Lime;
 					LedDrive2.BackColor = Color.Lime;
-					lblAllow.Text = "";
+					lblArrow.Text = "";
 					break;
 				case HDDSTS_ERR_DRV1://DRIVE1エラー
 					lblSmartState.Text = "DRIVE1 failure";
 					LedDrive1.BackColor = Color.Red;
 					LedDrive2.BackColor = Color.Lime;
-					lblAllow.Text = "";
+					lblArrow.Text = "";
 					break;
 				case HDDSTS_ERR_DRV2://DRIVE2エラー
 					lblSmartState.Text = "DRIVE2 failure";
 					LedDrive1.BackColor = Color.Lime;
 					LedDrive2.BackColor = Color.Red;
-					lblAllow.Text = "";
+					lblArrow.Text = "";
 					break;
 				case  HDDSTS_RECON_1://DRIVE1←DRIVE2
 					if (fcsoftrasGetMirrorReconProgressP(HDDSTS_PRI_MAS , ref progress) == FCSRASAPI_SUCCESS) {
@@ -278,7 +278,7 @@ namespace FcMirrorVCS
 					// Orange marks the drive being copied to, and the arrow points to it.
 					LedDrive1.BackColor = Color.Orange;
 					LedDrive2.BackColor = Color.Lime;
-					lblAllow.Text = "<<";
+					lblArrow.Text = "<<";
 					break;
 				case HDDSTS_RECON_2://DRIVE1→DRIVE2
 					if (fcsoftrasGetMirrorReconProgressP(HDDSTS_PRI_MAS , ref progress) == FCSRASAPI_SUCCESS) {
@@ -288,19 +288,19 @@ namespace FcMirrorVCS
 					}
 					LedDrive1.BackColor = Color.Lime;
 					LedDrive2.BackColor = Color.Orange;
-					lblAllow.Text = ">>";
+					lblArrow.Text = ">>";
 					break;
 				case HDDSTS_RECON_SKIP_1://DRIVE1
 					lblSmartState.Text = "Skip recon(DRIVE1)";
 					LedDrive1.BackColor = Color.Lime;
 					LedDrive2.BackColor = Color.Lime;
-					lblAllow.Text = "";
+					lblArrow.Text = "";
 					break;
 				case HDDSTS_RECON_SKIP_2://DRIVE2
 					lblSmartState.Text = "Skip recon(DRIVE2)";
 					LedDrive1.BackColor = Color.Lime;
 					LedDrive2.BackColor = Color.Lime;
-					lblAllow.Text = "";
+					lblArrow.Text = "";
 					break;
 				case HDDSTS_PATROLRD://Patrol read
 					if (fcsoftrasGetMirrorReconProgressP(HDDSTS_PRI_MAS, ref progress)== FCSRASAPI_SUCCESS) {
@@ -310,14 +310,14 @@ namespace FcMirrorVCS
 					}
 					LedDrive1.BackColor = Color.Lime;
 					LedDrive2.BackColor = Color.Lime;
-					lblAllow.Text = "";
+					lblArrow.Text = "";
 					break;
 				}
 			}else{
 				// Every non-success return, FCSRASAPI_DRVERR included, is shown as no mirror
 				// board.
 				lblSmartState.Text = "None mirror board";
-				lblAllow.Text = "";
+				lblArrow.Text = "";
 				LedDrive1.BackColor = Color.White;
 				LedDrive2.BackColor = Color.White;
 			}

@@ -59,7 +59,7 @@ public class FormTests
 			Assert.AreEqual(text, form.lblSmartState.Text);
 			Assert.AreEqual(Color.FromName(led1), form.LedDrive1.BackColor);
 			Assert.AreEqual(Color.FromName(led2), form.LedDrive2.BackColor);
-			Assert.AreEqual(arrow, form.lblAllow.Text);
+			Assert.AreEqual(arrow, form.lblArrow.Text);
 		}
 	}
 
